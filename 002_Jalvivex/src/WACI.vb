@@ -332,7 +332,8 @@ Public Class WACI
     End Sub
 
     ''' <summary>
-    ''' Probes the box first, then replaces every wrapper so all of them point at the current mIP.
+    ''' Probes the box first, then replaces every wrapper so all of them point at the current mIP,
+    ''' and raises Connected, with the wrappers in place, when the probe succeeded.
     ''' Replacing them discards anything the old wrappers held, including the reused serial, IR, DIO
     ''' and event request objects.
     ''' </summary>
@@ -356,6 +357,7 @@ Public Class WACI
         Logs = New Log_Class(mIP)
         Telnet = New Telnet_Class(mIP)
         Buzzer = New Buzzer_Class(mIP)
+        If bStatus Then RaiseEvent Connected(Me, EventArgs.Empty)
     End Sub
 #End Region
 

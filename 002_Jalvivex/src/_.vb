@@ -228,6 +228,9 @@ Class LoadVars
             part1 = pNew.Substring(i + 3)
             part2 = pNew.Substring(0, i)
             pNew = part2 + Chr(CInt(baseN2dec(temp, 16))) + part1
+            ' The search goes on after the decoded character, so each escape is decoded once and
+            ' "%2541" gives "%41".
+            i += 1
         Loop
         Return pNew
     End Function
