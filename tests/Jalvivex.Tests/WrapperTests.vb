@@ -1,0 +1,233 @@
+''' <summary>
+''' The library's wrappers, L3 to L17, each against the box stand-in.
+''' </summary>
+Public Class WrapperTests
+    Inherits BoxTest
+
+    <Fact> Public Sub L3_Errors_TellTheLastRefusedCall()
+        Assert.False(Waci.Relay.On(99))
+        Assert.Equal(3, Waci.Errors.GetLastErrorCode())
+        Assert.Equal("Relay_On: port 99 is out of range 1 to 8", Waci.Errors.GetLastErrorString())
+        Assert.Equal("Request: Param1=99", Waci.Errors.GetLastExtendedErrorString())
+    End Sub
+
+    <Fact> Public Sub L4_General_ReadsTheBoxWideState()
+        Waci.Relay.On(2)
+        Assert.Equal({"0", "1", "0", "0", "0", "0", "0", "0", "1", "1", "1", "1", "1", "1", "1", "1"}, Waci.General.AllState_Get().Cast(Of String)())
+        Assert.Equal(99, Waci.General.GetMachineType())
+        Assert.Equal("WaciBox stand-in 1.0", Waci.General.GetFirmwareVersion())
+        Assert.True(Waci.General.ValidatePassword("secret"))
+        Assert.False(Waci.General.ValidatePassword("guess"))
+        Assert.InRange(Waci.General.GetDate(), DateTime.Now.AddSeconds(-5), DateTime.Now.AddSeconds(5))
+        Dim started As DateTime = DateTime.Now
+        Assert.True(Waci.General.Sleep(200))
+        Assert.True((DateTime.Now - started).TotalMilliseconds >= 190)
+        Assert.Empty(Errors)
+    End Sub
+
+    <Fact> Public Sub L5_Network_AnswersAndPostsAndMails()
+        Assert.Equal(1, Waci.Network.GetNetCardCount())
+        Assert.Equal("127.0.0.1", Waci.Network.GetIPAddress())
+        Assert.Equal("127.0.0.1", Waci.Network.GetIpAddressEX(1))
+        Assert.Equal("255.255.255.0", Waci.Network.GetSubnetMask())
+        Assert.Equal("255.255.255.0", Waci.Network.GetSubnetMaskEX(1))
+        Dim url As String = "http://" & Waci.IPAddress & "/RPC"
+        Assert.Equal("status=1&response1=WaciBox+stand-in+1.0", Waci.Network.PostHtmlData(url, "method=GetFirmwareVersion"))
+        Assert.Equal("status=1&response1=1", Waci.Network.PostHtmlDataEx(1, url, False, "method=Net_GetNetCardCount", 1000))
+        Assert.Equal(1, Waci.Network.SendMail("box@here", "you@there", "", "", "Door", "It opened."))
+        Assert.Equal(1, Waci.Network.SendMailEx(1, "box@here", "me@there", "", "", "", "", "", "Lamp", False, "It is on."))
+        Dim mails() As String = Directory.GetFiles(Path.Combine(Folder, "outbox")).OrderBy(Function(f) f).Select(AddressOf File.ReadAllText).ToArray()
+        Assert.Equal("From: box@here" & vbCrLf & "To: you@there" & vbCrLf & "Cc: " & vbCrLf & "Bcc: " & vbCrLf & "Subject: Door" & vbCrLf & vbCrLf & "It opened.", mails(0))
+        Assert.Contains("To: me@there", mails(1))
+        Assert.EndsWith("Subject: Lamp" & vbCrLf & vbCrLf & "It is on.", mails(1))
+    End Sub
+
+    <Fact> Public Sub L6_Serial_LoopsBackPerPort()
+        Assert.Equal("port 2: 9600,N,8,1", Waci.Serial.GetSettings(2))
+        Assert.Equal(3, Waci.Serial.Send(2, "abc"))
+        Assert.Equal(3, Waci.Serial.ReadBufferCount(2))
+        Assert.Equal(0, Waci.Serial.ReadBufferCount(1))
+        Assert.Equal("abc", Waci.Serial.Read(2))
+        Assert.Equal(0, Waci.Serial.ReadBufferCount(2))
+        Waci.Serial.Send(1, "xyz")
+        Assert.True(Waci.Serial.ClearReadBuffer(1))
+        Assert.Equal("", Waci.Serial.Read(1))
+        Assert.Equal(2, Waci.Serial.GetPortCount())
+    End Sub
+
+    <Fact> Public Sub L7_Relay_SwitchesAndTells()
+        Assert.True(Waci.Relay.On(3))
+        Assert.Equal(1, Waci.Relay.GetState(3))
+        Assert.True(Waci.Relay.Off(3))
+        Assert.Equal(0, Waci.Relay.GetState(3))
+        Assert.Equal(8, Waci.Relay.GetPortCount())
+    End Sub
+
+    <Fact> Public Sub L8_DIO_InputsArePulledUpAndOutputsFollowTheirMode()
+        Assert.Equal(1, Waci.DIO.Read(2))
+        Assert.Equal({0L, 1L}, {Waci.DIO.IsOutput(2), Waci.DIO.IsPulledUp(2)})
+        Assert.True(Waci.DIO.OutputMode_Close(2))
+        Assert.Equal({0L, 1L, 0L}, {Waci.DIO.Read(2), Waci.DIO.IsOutput(2), Waci.DIO.IsPulledUp(2)})
+        Assert.True(Waci.DIO.OutputMode_Open(2))
+        Assert.Equal(1, Waci.DIO.Read(2))
+        Assert.Equal(8, Waci.DIO.GetPortCount())
+    End Sub
+
+    <Fact> Public Sub L9_AD_StoresAndConvertsLevels()
+        Assert.True(Waci.AD.SetVoltage(1, 2.5))
+        Assert.Equal(2.5, Waci.AD.ReadVoltage(1))
+        Assert.Equal(512, Waci.AD.ReadDigital(1))
+        Assert.True(Waci.AD.SetDigital(2, 1023))
+        Assert.Equal(5.0, Waci.AD.ReadVoltage(2))
+        Assert.Equal({0.0, 5.0}, {Waci.AD.MinVoltage(1), Waci.AD.MaxVoltage(1)})
+        Assert.Equal({0L, 1023L}, {Waci.AD.MinDigital(1), Waci.AD.MaxDigital(1)})
+        Assert.Equal(5.0, Waci.AD.DigitalToVoltage(1, 1023))
+        Assert.Equal(4, Waci.AD.GetPortCount())
+    End Sub
+
+    <Fact> Public Sub L10_IR_SendsKnownCommandsAndListsGroups()
+        Assert.True(Waci.IR.SendCommand(2, "VCR", "stop"))
+        Assert.True(Waci.IR.SendCommandEx(1, "VCR", "play", "1", "2"))
+        Assert.True(Waci.IR.SendData(1, 0, "A0f1"))
+        Assert.Empty(Errors)
+        Assert.False(Waci.IR.SendData(1, 0, "xyz"))
+        Assert.False(Waci.IR.SendCommand(1, "VCR", "rewind"))
+        Assert.Equal({"IR_SendData", "IR_SendCommand"}, Errors.Select(Function(e) e.Method))
+        Assert.Equal("VCR", Waci.IR.ListAllGroups())
+        Assert.Equal("play,stop", Waci.IR.ListAllCommandsInGroup("VCR"))
+        Assert.Equal({"VCR.play", "VCR.stop"}, Waci.IR.ListAllCommands().Cast(Of String)())
+        Assert.Equal({"Stand-in", "VCR-1", "Universal", "the stand-in's own group"},
+                     {Waci.IR.GetGroupMake("VCR"), Waci.IR.GetGroupModel("VCR"), Waci.IR.GetGroupRemote("VCR"), Waci.IR.GetGroupComment("VCR")})
+        Assert.Equal(2, Waci.IR.GetPortCount())
+    End Sub
+
+    <Fact> Public Sub L11_EventManager_EnablesAndWaitsOnChanges()
+        Assert.True(Waci.Event_Manager.IsEventManagerEnabled())
+        Assert.True(Waci.Event_Manager.EnableEventManager(False))
+        Assert.False(Waci.Event_Manager.IsEventManagerEnabled())
+        Assert.False(Waci.Events.TriggerEventByName("myEvent"))
+        Assert.Equal("the event manager is disabled", Assert.Single(Errors).Message)
+        Assert.True(Waci.Event_Manager.EnableEventManager(True))
+        Dim switcher As New Threading.Thread(
+            Sub()
+                Threading.Thread.Sleep(300)
+                Dim relay As New Jalvivex.WACI.Relay_Class(Waci.IPAddress)
+                relay.On(5)
+            End Sub)
+        switcher.Start()
+        Assert.Equal(1, Waci.Event_Manager.WaitOnChangeEvent(3, 5000))
+        Assert.Equal(0, Waci.Event_Manager.WaitOnChangeEvent(3, 50))
+    End Sub
+
+    <Fact> Public Sub L12_Events_AreAddedReadChangedClonedAndDeleted()
+        Dim ev = Waci.Events
+        Dim id As Integer = CInt(ev.AddEvent("door", 1, 0, "DIO", "1"))
+        Assert.Equal(id, ev.GetEventByName("door"))
+        Assert.Equal(2, ev.GetEventCount())
+        Assert.Equal(id, ev.GetEventByIndex(1))
+        Assert.Equal(1, ev.GetEventIndexByID(id))
+        Assert.Equal({1L, CLng(id)}, ev.GetEventIds().Cast(Of Long)())
+        Assert.Equal({"door", "DIO", "1", "", ""}, {ev.GetEventName(id), ev.GetEventSource(id), ev.GetEventMatch(id), ev.GetEventGroup(id), ev.GetEventHost(id)})
+        Assert.Equal({1L, 0L, 0L}, {ev.GetEventType(id), ev.GetEventConcurrent(id), ev.GetEventSchClockType(id)})
+        Assert.Equal("1", ev.GetEventNetCard(id))
+        Assert.True(ev.SetEventByID(id, "gate", 2, 1, "AD", "2"))
+        Assert.True(ev.SetEventByName("gate", 3, 0, "AD", "4"))
+        Assert.Equal({"gate", "3", "0", "AD", "4"}, ev.GetEventInfo(id).Cast(Of String)().Take(5))
+        Assert.True(ev.SetEventSchedule(id, 1, 2, 3, 2027, 4, 5, 6, 7))
+        Assert.Equal({1L, 2L, 3L, 2027L, 4L, 5L, 6L, 7L},
+                     {ev.GetEventSchRecurType(id), ev.GetEventSchMaskOrDay(id), ev.GetEventSchMonth(id), ev.GetEventSchYear(id),
+                      ev.GetEventSchRecurEveryN(id), ev.GetEventSchHour(id), ev.GetEventSchMinute(id), ev.GetEventSchSecond(id)})
+        Assert.True(ev.SetEventOption(id, EventOptions.Disable, "1"))
+        Assert.Equal({1L, 0L}, {ev.GetEventOption(id, EventOptions.Disable), ev.GetEventOption(id, EventOptions.Concurrent)})
+        Dim copy As Integer = CInt(ev.CloneEventById(1, 1, "copy"))
+        Assert.Equal("copy", ev.GetEventName(copy))
+        Assert.True(ev.TriggerEventByName("copy", "200", "1", "1"))
+        Assert.Equal(1, Waci.Relay.GetState(1))
+        Assert.True(ev.DeleteEventByName("copy"))
+        Assert.True(ev.DeleteEventById(id))
+        Assert.Equal({1L}, ev.GetEventIds().Cast(Of Long)())
+        Assert.Empty(Errors)
+    End Sub
+
+    <Fact> Public Sub L13_Actions_OfAnEventAreKeptAndCarriedOut()
+        Dim act = Waci.Actions
+        Dim ev As Integer = CInt(Waci.Events.AddEvent("lamp", 0, 0, "", ""))
+        Assert.True(act.AddActionByEventID(ev, "on", 0, 0, 1, 0, "2", "1"))
+        Assert.True(Waci.Events.TriggerEventByName("lamp"))
+        Assert.Equal(1, Waci.Relay.GetState(2))
+        Assert.True(act.AddActionByEventID(ev, "off", 0, 10, 0.5, 20, "3", "0"))
+        Dim first As Integer = CInt(act.GetActionByIndex(ev, 0)), second As Integer = CInt(act.GetActionByName(ev, "off"))
+        Assert.Equal(2, act.GetActionCount(ev))
+        Assert.Equal({CLng(first), CLng(second)}, act.GetActionIds(ev).Cast(Of Long)())
+        Assert.Equal({"off", "3", "0", ""}, {act.GetActionName(second), act.GetActionPort(second), act.GetActionOutput(second), act.GetActionHost(second)})
+        Assert.Equal({0L, 20L}, {act.GetActionType(second), act.GetActionStopAfter(second)})
+        Assert.Equal({10.0, 0.5}, {act.GetActionDelay(second), act.GetActionDutyCycle(second)})
+        Assert.True(act.MoveActionByIndex(ev, 1, 0))
+        Assert.Equal(second, act.GetActionByIndex(ev, 0))
+        Assert.True(act.SetActionByID(first, "on2", 0, 0, 1, 0, "4", "1"))
+        Assert.True(act.SetActionByIndex(ev, 0, "off2", 0, 0, 1, 0, "5", "1"))
+        Assert.True(act.SetActionByName(ev, "off2", 0, 0, 1, 0, "6", "1"))
+        Assert.True(act.SetActionHost(first, "10.0.0.9"))
+        Assert.True(act.SetActionOption(first, ActionOptions.Disable, 1))
+        Assert.Equal(1, act.GetActionOption(first, ActionOptions.Disable))
+        Assert.Equal({"on2", "0", "0", "1", "0", "4", "1", "10.0.0.9"}, act.GetActionInfo(first).Cast(Of String)().Take(8))
+        Assert.Equal("6", act.GetActionPort(second))
+        Assert.True(act.DeleteActionByName(ev, "off2"))
+        Assert.True(act.DeleteActionByIndex(ev, 0))
+        Assert.True(act.AddActionByEventID(ev, "again", 0, 0, 1, 0, "7", "1"))
+        Assert.True(act.DeleteActionByID(CInt(act.GetActionByName(ev, "again"))))
+        Assert.Equal(0, act.GetActionCount(ev))
+        Assert.Empty(Errors)
+    End Sub
+
+    <Fact> Public Sub L14_Variables_AreAddedAssignedReadAndDeleted()
+        Dim var = Waci.Variables
+        Dim id As Integer = CInt(var.AddVariable("level", 1, "low", "high", 0))
+        Assert.Equal(id, var.GetVariableByName("level"))
+        Assert.Equal("high", var.GetVariableValue(id))
+        Assert.Equal({"level", "low", ""}, {var.GetVariableName(id), var.GetVariableDefault(id), var.GetVariableGroup(id)})
+        Assert.Equal({1L, 0L}, {var.GetVariableType(id), var.GetVariablePersist(id)})
+        Assert.Equal(2, var.GetVariableCount())
+        Assert.Equal(id, var.GetVariableByIndex(1))
+        Assert.True(var.AssignVariable("level", False, "mid"))
+        Assert.Equal("mid", var.ReadVariable("level"))
+        Assert.False(var.AssignVariable("level", True, "1+1"))
+        Assert.Equal("AssignVariable", Assert.Single(Errors).Method)
+        Assert.True(var.SetVariableByID(id, "depth", 2, "0", "7", 1))
+        Assert.True(var.SetVariableByName("depth", 2, "0", "8", 1))
+        Assert.True(var.SetVariableGroup(id, "tank"))
+        Assert.Equal({"depth", "8", "tank"}, {var.GetVariableName(id), var.GetVariableValue(id), var.GetVariableGroup(id)})
+        Assert.True(var.WriteVariable("depth", "9"))
+        Assert.Equal("9", var.ReadVariable("depth"))
+        Assert.True(var.DeleteVariableByName("depth"))
+        Assert.True(var.DeleteVariableByID(CInt(var.GetVariableByName("myVariable"))))
+        Assert.Equal(0, var.GetVariableCount())
+    End Sub
+
+    <Fact> Public Sub L15_Logs_AreWrittenReadClearedAndListed()
+        Assert.True(Waci.Logs.Write("a.log", False, "one ", 0))
+        Assert.True(Waci.Logs.Write("C:\logs\a.log", False, "two", 5))
+        Assert.Equal("e two", Waci.Logs.ReadFile("a.log", 100))
+        Assert.True(Waci.Logs.ClearFile("a.log"))
+        Assert.Equal("", Waci.Logs.ReadFile("a.log", 100))
+        Assert.True(Waci.Logs.Write("b.log", False, "x", 0))
+        Assert.Equal({"a.log", "b.log", ""}, {Waci.Logs.FirstFile("*.log"), Waci.Logs.NextFile("*.log"), Waci.Logs.NextFile("*.log")})
+        Assert.Empty(Errors)
+    End Sub
+
+    <Fact> Public Sub L16_Telnet_LoopsBack()
+        Assert.Equal(5, Waci.Telnet.Send(1, "hello", 100))
+        Assert.Equal(5, Waci.Telnet.ReadBufferCount(1))
+        Assert.Equal("hello", Waci.Telnet.Read(1))
+        Waci.Telnet.Send(1, "again", 100)
+        Assert.True(Waci.Telnet.ClearReadBuffer(1))
+        Assert.Equal(0, Waci.Telnet.ReadBufferCount(1))
+    End Sub
+
+    <Fact> Public Sub L17_Buzzer_SwitchesAndTells()
+        Assert.True(Waci.Buzzer.On())
+        Assert.Equal(1, Waci.Buzzer.GetState())
+        Assert.True(Waci.Buzzer.Off())
+        Assert.Equal(0, Waci.Buzzer.GetState())
+    End Sub
+End Class
