@@ -2641,7 +2641,7 @@ ByVal subject As String, ByVal IsExpression As Boolean, ByVal body As String) As
             Return False
         End Function
 
-        Public Function AddActionByEventName(ByVal eventName As Int32, ByVal name As String, ByVal type As Int32, ByVal delay As Int32, ByVal dutyCycle As Double, ByVal stopAfter As Int32, ByVal port As String, ByVal output As String) As Boolean
+        Public Function AddActionByEventName(ByVal eventName As String, ByVal name As String, ByVal type As Int32, ByVal delay As Int32, ByVal dutyCycle As Double, ByVal stopAfter As Int32, ByVal port As String, ByVal output As String) As Boolean
             Dim Tmp As LoadVars = New LoadVars
             Dim Response As String
             Tmp.Method = "AddActionByEvName"

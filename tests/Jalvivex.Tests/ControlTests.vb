@@ -82,6 +82,24 @@ Public Class ControlTests
         Assert.All(Errors, Sub(e) Assert.Equal({"7", "refused", "by the test"}, {CStr(e.ErrorCode), e.Message, e.Description}))
     End Sub
 
+    <Fact> Public Sub L18_Designer_HidesTheListedPropertiesAndEvents()
+        Dim properties As New Hashtable(), events As New Hashtable()
+        For Each descriptor As ComponentModel.PropertyDescriptor In ComponentModel.TypeDescriptor.GetProperties(Waci)
+            properties(descriptor.Name) = descriptor
+        Next
+        For Each descriptor As ComponentModel.EventDescriptor In ComponentModel.TypeDescriptor.GetEvents(Waci)
+            events(descriptor.Name) = descriptor
+        Next
+        Dim designer As New WACIDesigner()
+        For Each filter As String In {"PreFilterProperties", "PreFilterEvents"}
+            GetType(WACIDesigner).GetMethod(filter, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(designer, {If(filter.EndsWith("Events"), events, properties)})
+        Next
+        Assert.False(properties.ContainsKey("Tag") OrElse properties.ContainsKey("Enabled") OrElse properties.ContainsKey("AllowDrop"))
+        Assert.True(properties.ContainsKey("IPAddress") AndAlso properties.ContainsKey("ShowImage"))
+        Assert.False(events.ContainsKey("DragDrop") OrElse events.ContainsKey("Load") OrElse events.ContainsKey("Validating"))
+        Assert.True(events.ContainsKey("Error") AndAlso events.ContainsKey("Connected"))
+    End Sub
+
     ''' <summary>
     ''' Shows the error dialog modally; once it is open, look (which only notes what it sees) reads and
     ''' clicks it.

@@ -25,10 +25,15 @@ Public Class DemoTests
         Assert.Empty(Errors)
     End Sub
 
-    <Fact> Public Sub T4_Relay_SwitchesOnThenOff()
+    <Fact> Public Sub T4_Relay_PulsesOnThenOff()
+        Dim seen As Long
+        Dim watcher As New Threading.Thread(Sub() seen = New Jalvivex.WACI.EventMgr_Class(Waci.IPAddress).WaitOnChangeEvent(1, 5000))
+        watcher.Start()
+        Threading.Thread.Sleep(1000)
         Assert.True(Waci.Relay.On(1))
-        Assert.Equal(1, Waci.Relay.GetState(1))
         Assert.True(Waci.Relay.Off(1))
+        watcher.Join()
+        Assert.Equal(1, seen)
         Assert.Equal(0, Waci.Relay.GetState(1))
     End Sub
 

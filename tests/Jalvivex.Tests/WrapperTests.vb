@@ -110,7 +110,7 @@ Public Class WrapperTests
         Assert.True(Waci.Event_Manager.EnableEventManager(True))
         Dim switcher As New Threading.Thread(
             Sub()
-                Threading.Thread.Sleep(300)
+                Threading.Thread.Sleep(1000)
                 Dim relay As New Jalvivex.WACI.Relay_Class(Waci.IPAddress)
                 relay.On(5)
             End Sub)
@@ -174,7 +174,7 @@ Public Class WrapperTests
         Assert.Equal("6", act.GetActionPort(second))
         Assert.True(act.DeleteActionByName(ev, "off2"))
         Assert.True(act.DeleteActionByIndex(ev, 0))
-        Assert.True(act.AddActionByEventID(ev, "again", 0, 0, 1, 0, "7", "1"))
+        Assert.True(act.AddActionByEventName("lamp", "again", 0, 0, 1, 0, "7", "1"))
         Assert.True(act.DeleteActionByID(CInt(act.GetActionByName(ev, "again"))))
         Assert.Equal(0, act.GetActionCount(ev))
         Assert.Empty(Errors)
