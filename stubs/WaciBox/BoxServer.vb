@@ -14,17 +14,21 @@ Public Class BoxServer
     ''' </summary>
     Public Sub New(ByVal box As Box, Optional ByVal port As Integer = 0)
         Me.Box = box
-        If port = 0 Then
-            Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-            probe.Start()
-            port = CType(probe.LocalEndpoint, IPEndPoint).Port
-            probe.Stop()
-        End If
-        Me.Port = port
-        Listener.Prefixes.Add("http://*:" & port & "/")
+        Me.Port = If(port = 0, FreePort(), port)
+        Listener.Prefixes.Add("http://*:" & Me.Port & "/")
         Listener.Start()
         Listener.BeginGetContext(AddressOf Accept, Nothing)
     End Sub
+
+    ''' <summary>
+    ''' A loopback port that nothing listens on now.
+    ''' </summary>
+    Public Shared Function FreePort() As Integer
+        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        FreePort = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+    End Function
 
     Private Sub Accept(ByVal result As IAsyncResult)
         Dim context As HttpListenerContext

@@ -29,10 +29,7 @@ Public MustInherit Class BoxTest
     ''' A loopback address where nothing listens.
     ''' </summary>
     Public Shared Function DeadAddress() As String
-        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        probe.Start()
-        DeadAddress = "127.0.0.1:" & CType(probe.LocalEndpoint, Net.IPEndPoint).Port
-        probe.Stop()
+        Return "127.0.0.1:" & WaciBox.BoxServer.FreePort()
     End Function
 
     ''' <summary>
