@@ -274,8 +274,10 @@ Public Class WACI
         Dim TextHeight As Single
         Dim textTop As Int32 = 0
         Font = New Font("Arial", 10, FontStyle.Regular)
+        Font.Dispose()
         Font = Me.Font
         Brush = New SolidBrush(System.Drawing.Color.Black)
+        Brush.Dispose()
         Brush = New System.Drawing.SolidBrush(Me.ForeColor)
 
         ' Text is measured before the image is drawn, because the text height decides how much
@@ -309,6 +311,7 @@ Public Class WACI
         ' gives a negative offset and clips on the left.
         If bAutoSize Then WaciText = CType((Me.Width / 2), Int32) - CType(((TextWidth + TextHeight) / 2), Int32)
         g.DrawString(mIP, Font, Brush, WaciText, textTop)
+        Brush.Dispose()
 
         If bStatus Then
             Brush = New SolidBrush(System.Drawing.Color.Green)
@@ -317,7 +320,7 @@ Public Class WACI
         End If
         ' The light sits right after the text and 2 pixels below the text top.
         g.FillEllipse(Brush, TextWidth + WaciText, textTop + 2, TextHeight, TextHeight)
-        g.Dispose()
+        Brush.Dispose()
     End Sub
 #End Region
 

@@ -7,11 +7,12 @@ Imports System.Windows.Forms
 
 Public Module Dialog
     Public Function ShowError(ByVal title As String, ByVal message As String, ByVal details As String) As DialogResult
-        Dim msgBox As New frmMsgBox()
-        msgBox.Title = title
-        msgBox.Message = message
-        msgBox.Details = details
-        Return msgBox.ShowDialog()
+        Using msgBox As New frmMsgBox()
+            msgBox.Title = title
+            msgBox.Message = message
+            msgBox.Details = details
+            Return msgBox.ShowDialog()
+        End Using
     End Function
 End Module
 
@@ -69,7 +70,7 @@ Class LoadVars
     ''' callers must test for.
     ''' </summary>
     Sub ReadParam(ByVal name As String, ByRef returnInfo As String)
-        Dim pLoc As Integer = Array.IndexOf(ParamName, name)
+        Dim pLoc As Integer = If(ParamName Is Nothing, -1, Array.IndexOf(ParamName, name))
         If pLoc <> -1 Then
             returnInfo = ParamValue(pLoc)
         Else
@@ -91,7 +92,7 @@ Class LoadVars
             RetValue(iRets) = HexADize(value)
         Else
             'Parameter alredy exist, replace it
-            RetValue(pLoc) = value
+            RetValue(pLoc) = HexADize(value)
         End If
     End Sub
 
@@ -123,8 +124,7 @@ Class LoadVars
             Dim wC As New System.Net.WebClient()
             wC.Headers.Add("Content-Type", "application/x-www-form-urlencoded")
             Dim pString As String = GetParams()
-            ' Parameters go out exactly as stored, with no URL encoding; ASCII turns any non-ASCII
-            ' character into "?".
+            ' Parameter values go out URL-encoded, so "&" and "=" in a value stay inside it.
             Dim pArray() As Byte = System.Text.Encoding.ASCII.GetBytes(pString)
             Dim Response() As Byte = wC.UploadData(url, "POST", pArray)
             ' Results are loaded into targetObject, which may be this same instance.
@@ -180,7 +180,7 @@ Class LoadVars
             p += "&"
             p += ParamName(i)
             p += "="
-            p += ParamValue(i)
+            p += System.Net.WebUtility.UrlEncode(ParamValue(i))
         Next
         Return p
     End Function
@@ -221,9 +221,9 @@ Class LoadVars
         ' "+" becomes a space before any %XX escape is read, so "%2B" still decodes to a literal
         ' "+". For example, "a+b%41" gives "a bA".
         pNew = pNew.Replace("+", " ")
-        Do While i <= value.Length - 3
+        Do While i <= pNew.Length - 3
             i = pNew.IndexOf("%", i)
-            If i = -1 Then Exit Do
+            If i = -1 Or i > pNew.Length - 3 Then Exit Do
             temp = pNew.Substring(i, 3).Replace("%", "")
             part1 = pNew.Substring(i + 3)
             part2 = pNew.Substring(0, i)

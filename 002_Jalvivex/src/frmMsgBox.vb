@@ -77,6 +77,7 @@ Public Class frmMsgBox
         lblMessage.AutoSize = False
         newHeight = tmpGraphics.MeasureString(lblMessage.Text, _
                     lblMessage.Font, width).Height
+        tmpGraphics.Dispose()
 
         'now we know how tall the message is, set the label's
         'height and size the form to whichever is bigger: the height of the buttons

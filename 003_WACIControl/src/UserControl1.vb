@@ -119,6 +119,7 @@ Partial Public Class UserControl1
         ' Centering counts the text plus the dot, whose diameter is half a line height.
         If bAutoSize Then iMargin2 = CInt(Me.Width / 2) - CInt((stringSize + FontSize) / 2)
         g.DrawString(mIP, sFont, b, iMargin2, iStart)
+        b.Dispose()
 
         If bStatus Then
             b = New SolidBrush(Color.Green)
@@ -129,7 +130,8 @@ Partial Public Class UserControl1
         ' sits at the middle of the text line.
         g.FillEllipse(b, stringSize + iMargin2, iStart + FontSize / 2, FontSize, FontSize)
 
-        g.Dispose()
+        b.Dispose()
+        sFont.Dispose()
 
     End Sub
 

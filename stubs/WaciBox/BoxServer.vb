@@ -43,7 +43,7 @@ Public Class BoxServer
             Dim fields As New Dictionary(Of String, String)
             For Each pair As String In New StreamReader(context.Request.InputStream, Encoding.ASCII).ReadToEnd().Split("&"c)
                 Dim i As Integer = pair.IndexOf("="c)
-                If i > 0 Then fields(pair.Substring(0, i)) = pair.Substring(i + 1)
+                If i > 0 Then fields(pair.Substring(0, i)) = WebUtility.UrlDecode(pair.Substring(i + 1))
             Next
             reply = Box.Answer(fields, context.Request.Url.Host)
         Else

@@ -53,6 +53,8 @@ Public Class DemoTests
     <Fact> Public Sub T8_SetVar_StoresTheTextAlsoWhenEmpty()
         Assert.True(Waci.Variables.WriteVariable("myVariable", "42"))
         Assert.Equal("42", Waci.Variables.ReadVariable("myVariable"))
+        Assert.True(Waci.Variables.WriteVariable("myVariable", "a&b=c d+1%"))
+        Assert.Equal("a&b=c d+1%", Waci.Variables.ReadVariable("myVariable"))
         Assert.True(Waci.Variables.WriteVariable("myVariable", ""))
         Assert.Equal("", Waci.Variables.ReadVariable("myVariable"))
     End Sub

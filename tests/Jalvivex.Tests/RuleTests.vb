@@ -7,7 +7,7 @@ Public Class RuleTests
 
     <Fact> Public Sub Parser_SplitsDecodesOnceAndMarksAbsentKeys()
         Dim reply As New LoadVars()
-        reply.ResultXML = "status=1&no-value&a=1=2&b=x+y%41&c=%2B%25&d=%2541&e="
+        reply.ResultXML = "status=1&no-value&a=1=2&b=x+y%41&c=%2B%25&d=%2541&e=&f=%41%"
         reply.load()
         Dim read As Func(Of String, String) =
             Function(name As String) As String
@@ -15,7 +15,7 @@ Public Class RuleTests
                 reply.ReadReturn(name, value)
                 Return value
             End Function
-        Assert.Equal({"1", "1", "x yA", "+%", "%41", ""}, {read("status"), read("a"), read("b"), read("c"), read("d"), read("e")})
+        Assert.Equal({"1", "1", "x yA", "+%", "%41", "", "A%"}, {read("status"), read("a"), read("b"), read("c"), read("d"), read("e"), read("f")})
         Assert.Equal("500 Return parameter was not found.", read("no-value"))
         Assert.Equal("500 Return parameter was not found.", read("missing"))
     End Sub
