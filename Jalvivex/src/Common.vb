@@ -216,7 +216,7 @@ Class LoadVars
 
     Private Function HexADize(ByVal value As String) As String
         Dim i As Integer = 0
-        Dim temp, part1, part2, result As String
+        Dim temp, part1, part2 As String
         Dim pNew As String = value
         ' "+" becomes a space before any %XX escape is read, so "%2B" still decodes to a literal
         ' "+". For example, "a+b%41" gives "a bA".

@@ -64,7 +64,6 @@ Public Class WACI
         Public Description As String
 
         Public Sub New(ByVal fCode As String, ByVal sourceMethod As String, ByVal general As String, ByVal xtnd As String)
-            fCode = fCode
             ' The conversion throws InvalidCastException when the fault code text is not an
             ' integer. This constructor runs inside CheckError, so such a reply comes out as an
             ' exception from the calling RPC method, not through the Error event.
@@ -230,12 +229,9 @@ Public Class WACI
             Dim faultcode As String
             Dim errorCode As String
             Dim extended As String
-            Dim err_string As String
             x.ReadReturn("faultCode", faultcode)
             x.ReadReturn("response1", errorCode)
             x.ReadReturn("response2", extended)
-            err_string = faultcode + " " + x.Method + " failed." + vbCrLf
-            err_string = err_string & errorCode & vbCrLf & extended
             ' The method name comes from x itself, because here one LoadVars carries both request
             ' and reply.
             Dim er As ErrorArgs = New ErrorArgs(faultcode, x.Method, errorCode, extended)
@@ -268,16 +264,10 @@ Public Class WACI
     ''' </summary>
     Protected Overrides Sub OnPaint(ByVal pe As PaintEventArgs)
         Dim Brush As Brush
-        Dim Font As Font
         MyBase.OnPaint(pe)
         Dim g As Graphics = pe.Graphics
         Dim TextHeight As Single
         Dim textTop As Int32 = 0
-        Font = New Font("Arial", 10, FontStyle.Regular)
-        Font.Dispose()
-        Font = Me.Font
-        Brush = New SolidBrush(System.Drawing.Color.Black)
-        Brush.Dispose()
         Brush = New System.Drawing.SolidBrush(Me.ForeColor)
 
         ' Text is measured before the image is drawn, because the text height decides how much
@@ -1808,13 +1798,11 @@ ByVal subject As String, ByVal IsExpression As Boolean, ByVal body As String) As
         End Function
 
         Public Function GetGroupModel(ByVal group As String) As String
-            Dim status As String
             Dim Tmp As LoadVars = New LoadVars
             Dim Response As String
             Tmp.Method = "IR_GetGroupModel"
             Tmp.AddParam("Param1", group)
             Tmp.sendAndLoad("http://" & IP & "/RPC", Tmp)
-            Tmp.ReadReturn("status", status)
             If CheckError(Tmp) Then
                 Tmp.ReadReturn("response1", Response)
                 Return Response
