@@ -35,7 +35,7 @@ End Enum
 #Region "Load Variables Object"
 Class LoadVars
     Private tMethod As String
-    Public ResultXML As String
+    Public ResultText As String
     Private ParamName() As String
     Private ParamValue() As String
     ''' <summary>
@@ -128,10 +128,10 @@ Class LoadVars
             Dim pArray() As Byte = System.Text.Encoding.ASCII.GetBytes(pString)
             Dim Response() As Byte = wC.UploadData(url, "POST", pArray)
             ' Results are loaded into targetObject, which may be this same instance.
-            targetObject.ResultXML = System.Text.Encoding.ASCII.GetString(Response)
+            targetObject.ResultText = System.Text.Encoding.ASCII.GetString(Response)
             targetObject.load()
         Catch ex As Exception
-            targetObject.ResultXML = ""
+            targetObject.ResultText = ""
             targetObject.load()
         End Try
     End Sub
@@ -143,10 +143,10 @@ Class LoadVars
             Dim pString As String = GetParams()
             Dim pArray() As Byte = System.Text.Encoding.ASCII.GetBytes(pString)
             Dim Response() As Byte = wC.UploadData(url, method, pArray)
-            targetObject.ResultXML = System.Text.Encoding.ASCII.GetString(Response)
+            targetObject.ResultText = System.Text.Encoding.ASCII.GetString(Response)
             targetObject.load()
         Catch ex As Exception
-            targetObject.ResultXML = ""
+            targetObject.ResultText = ""
             targetObject.load()
         End Try
     End Sub
@@ -158,8 +158,8 @@ Class LoadVars
         ' 0.
         ReDim RetName(0)
         ReDim RetValue(0)
-        If ResultXML.Length = 0 Then Exit Sub
-        Dim pPart() As String = ResultXML.Split("&"c)
+        If ResultText.Length = 0 Then Exit Sub
+        Dim pPart() As String = ResultText.Split("&"c)
         If pPart.Length = 0 Then Exit Sub
         Dim i As Integer
         For i = 0 To UBound(pPart)

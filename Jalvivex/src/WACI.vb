@@ -109,10 +109,7 @@ Public Class WACI
     ''' light shows the result of the last address change or Load, not a live connection state.
     ''' </summary>
     Private bStatus As Boolean = False
-    ''' <summary>
-    ''' Backs CenterStatus despite its name.
-    ''' </summary>
-    Private bAutoSize As Boolean = True
+    Private bCenterStatus As Boolean = True
     Private mShowIm As Boolean = True
 #End Region
 
@@ -181,10 +178,10 @@ Public Class WACI
     ''' </summary>
     <Description("Determines whether to center the text/indicator.")> Public Property CenterStatus() As Boolean
         Get
-            Return bAutoSize
+            Return bCenterStatus
         End Get
         Set(ByVal Value As Boolean)
-            bAutoSize = Value
+            bCenterStatus = Value
             Me.Invalidate()
         End Set
     End Property
@@ -274,20 +271,18 @@ Public Class WACI
         ' vertical space the image may use.
         Dim TextWidth As Single = g.MeasureString(mIP, Font).Width
         TextHeight = g.MeasureString(mIP, Font).Height
-        Dim WaciText As Int32
+        Dim TextLeft As Int32
         If Me.ShowImage Then
             ' InitializeComponent never adds lilWaci to Controls, so the image appears only
             ' through the DrawImage call below.
-            Dim Imag As Image = lilWaci.Image
             ' The image gets all the height left above one line of text.
             Dim TotalHeight As Single = Me.Height - TextHeight
             ' Width is tied to height by this fixed factor, so the image keeps its proportions as
             ' the control is resized.
-            Dim x As Single = TotalHeight * 0.9074
-            ' Despite its name, y is the horizontal offset that centres the image; it is passed in
-            ' DrawImage's x position.
-            Dim y As Int32 = CType((Me.Width / 2), Int32) - CType((x / 2), Int32)
-            g.DrawImage(Imag, y, textTop, x, TotalHeight)
+            Dim ImageWidth As Single = TotalHeight * 0.9074
+            ' The image is centred across the control width.
+            Dim ImageLeft As Int32 = CType((Me.Width / 2), Int32) - CType((ImageWidth / 2), Int32)
+            g.DrawImage(lilWaci.Image, ImageLeft, textTop, ImageWidth, TotalHeight)
             ' Text starts directly below the image. Without the image, textTop stays 0 and the
             ' text sits at the top edge.
             textTop = CType(TotalHeight, Int32)
@@ -295,12 +290,12 @@ Public Class WACI
         ' From here TextHeight is the light's diameter, 65 percent of the line height, and it also
         ' feeds the centring below.
         TextHeight = CType((TextHeight * 0.65), Single)
-        WaciText = 0
+        TextLeft = 0
         ' Centres text plus light as one block. CType to Int32 rounds to nearest, with halves
         ' going to even, so the offset can shift by a pixel. A control narrower than the block
         ' gives a negative offset and clips on the left.
-        If bAutoSize Then WaciText = CType((Me.Width / 2), Int32) - CType(((TextWidth + TextHeight) / 2), Int32)
-        g.DrawString(mIP, Font, Brush, WaciText, textTop)
+        If bCenterStatus Then TextLeft = CType((Me.Width / 2), Int32) - CType(((TextWidth + TextHeight) / 2), Int32)
+        g.DrawString(mIP, Font, Brush, TextLeft, textTop)
         Brush.Dispose()
 
         If bStatus Then
@@ -309,7 +304,7 @@ Public Class WACI
             Brush = New SolidBrush(System.Drawing.Color.Red)
         End If
         ' The light sits right after the text and 2 pixels below the text top.
-        g.FillEllipse(Brush, TextWidth + WaciText, textTop + 2, TextHeight, TextHeight)
+        g.FillEllipse(Brush, TextWidth + TextLeft, textTop + 2, TextHeight, TextHeight)
         Brush.Dispose()
     End Sub
 #End Region
@@ -647,8 +642,8 @@ Public Class WACI
             Tmp.sendAndLoad("http://" & IP & "/RPC", Tmp)
             If CheckError(Tmp) Then
                 Tmp.ReadReturn("response1", Response)
-                Dim Ang() As String = Response.Split(","c)
-                ret = New DateTime(CType(Ang(0), Integer), CType(Ang(1), Integer), CType(Ang(2), Integer), CType(Ang(3), Integer), CType(Ang(4), Integer), CType(Ang(5), Integer), CType(Ang(6), Integer))
+                Dim Fields() As String = Response.Split(","c)
+                ret = New DateTime(CType(Fields(0), Integer), CType(Fields(1), Integer), CType(Fields(2), Integer), CType(Fields(3), Integer), CType(Fields(4), Integer), CType(Fields(5), Integer), CType(Fields(6), Integer))
                 Return ret
             End If
             Return Nothing

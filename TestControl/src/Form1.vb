@@ -15,7 +15,7 @@ Public Class Form1
     ''' The short text names the failing method and its message, and the expandable detail carries
     ''' the error code and description.
     ''' </summary>
-    Private Sub Waci1_Error(ByVal sender As Object, ByVal e As Jalvivex.WACI.ErrorArgs) Handles Waci.Error
+    Private Sub Waci_Error(ByVal sender As Object, ByVal e As Jalvivex.WACI.ErrorArgs) Handles Waci.Error
         Dim msgText As String
         Dim detailText As String
 

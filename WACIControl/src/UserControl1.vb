@@ -11,7 +11,7 @@ Partial Public Class UserControl1
     Private mIP As String = "10.10.10.10"
     Private mHost As String = ""
     Private bStatus As Boolean = True
-    Private bAutoSize As Boolean = True
+    Private bCenterStatus As Boolean = True
     Private mShowIm As Boolean = True
 
     <System.ComponentModel.Description("The IP Address of the WACI."), System.ComponentModel.DefaultValue("10.10.10.10")> Public Property IPAddress() As String
@@ -46,10 +46,10 @@ Partial Public Class UserControl1
 
     <System.ComponentModel.Description("Determines whether to center the text/indicator.")> Public Property CenterStatus() As Boolean
         Get
-            Return bAutoSize
+            Return bCenterStatus
         End Get
         Set(ByVal Value As Boolean)
-            bAutoSize = Value
+            bCenterStatus = Value
             Invalidate()
         End Set
     End Property
@@ -62,7 +62,7 @@ Partial Public Class UserControl1
 
     End Function
 
-    Private Sub WACI_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub UserControl1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
 
         ' Picture size and centering both depend on the control's size.
         Invalidate()
@@ -117,7 +117,7 @@ Partial Public Class UserControl1
 
         Dim iMargin2 As Integer = 0
         ' Centering counts the text plus the dot, whose diameter is half a line height.
-        If bAutoSize Then iMargin2 = CInt(Me.Width / 2) - CInt((stringSize + FontSize) / 2)
+        If bCenterStatus Then iMargin2 = CInt(Me.Width / 2) - CInt((stringSize + FontSize) / 2)
         g.DrawString(mIP, sFont, b, iMargin2, iStart)
         b.Dispose()
 

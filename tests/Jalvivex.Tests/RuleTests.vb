@@ -7,7 +7,7 @@ Public Class RuleTests
 
     <Fact> Public Sub Parser_SplitsDecodesOnceAndMarksAbsentKeys()
         Dim reply As New LoadVars()
-        reply.ResultXML = "status=1&no-value&a=1=2&b=x+y%41&c=%2B%25&d=%2541&e=&f=%41%"
+        reply.ResultText = "status=1&no-value&a=1=2&b=x+y%41&c=%2B%25&d=%2541&e=&f=%41%"
         reply.load()
         Dim read As Func(Of String, String) =
             Function(name As String) As String
