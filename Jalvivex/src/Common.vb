@@ -210,7 +210,6 @@ Class LoadVars
                 decv = decv + (inBase ^ strLen) * CInt(chr)
             End If
         Next
-        baseN2dec = decv
         Return decv
     End Function
 

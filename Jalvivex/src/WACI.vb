@@ -822,9 +822,9 @@ Public Class WACI
             Tmp.AddParam("Param1", CType(NetCard, String))
             Tmp.AddParam("Param2", Url)
             If IsExpression Then
-                Tmp.AddParam("Param3", CType(1, String))
+                Tmp.AddParam("Param3", "1")
             Else
-                Tmp.AddParam("Param3", CType(0, String))
+                Tmp.AddParam("Param3", "0")
             End If
             Tmp.AddParam("Param4", PostData)
             Tmp.AddParam("Param5", CType(Timeout, String))
@@ -876,9 +876,9 @@ ByVal subject As String, ByVal IsExpression As Boolean, ByVal body As String) As
             Tmp.AddParam("Param8", comment)
             Tmp.AddParam("Param9", subject)
             If IsExpression Then
-                Tmp.AddParam("Param10", CType(1, String))
+                Tmp.AddParam("Param10", "1")
             Else
-                Tmp.AddParam("Param10", CType(0, String))
+                Tmp.AddParam("Param10", "0")
             End If
             Tmp.AddParam("Param11", body)
             Tmp.sendAndLoad("http://" & IP & "/RPC", Tmp)
@@ -2507,8 +2507,8 @@ ByVal subject As String, ByVal IsExpression As Boolean, ByVal body As String) As
                 Tmp.ReadReturn("response" & CType(z, String), Response)
                 Do While Response <> "500 Return parameter was not found."
                     y += 1
-                    ReDim Preserve output(CType(y, Int32))
-                    output(CType(y, Int32)) = CType(Response, Int64)
+                    ReDim Preserve output(y)
+                    output(y) = CType(Response, Int64)
                     z += 1
                     Tmp.ReadReturn("response" & CType(z, String), Response)
                 Loop
@@ -2536,8 +2536,8 @@ ByVal subject As String, ByVal IsExpression As Boolean, ByVal body As String) As
                 Tmp.ReadReturn("response" & CType(z, String), Response)
                 Do While Response <> "500 Return parameter was not found."
                     y += 1
-                    ReDim Preserve output(CType(y, Int32))
-                    output(CType(y, Int32)) = Response
+                    ReDim Preserve output(y)
+                    output(y) = Response
                     z += 1
                     Tmp.ReadReturn("response" & CType(z, String), Response)
                 Loop
@@ -2631,7 +2631,7 @@ ByVal subject As String, ByVal IsExpression As Boolean, ByVal body As String) As
             Dim Tmp As LoadVars = New LoadVars
             Dim Response As String
             Tmp.Method = "AddActionByEvName"
-            Tmp.AddParam("Param1", CType(eventName, String))
+            Tmp.AddParam("Param1", eventName)
             Tmp.AddParam("Param2", name)
             Tmp.AddParam("Param3", CType(type, String))
             Tmp.AddParam("Param4", CType(delay, String))
@@ -3080,8 +3080,8 @@ ByVal subject As String, ByVal IsExpression As Boolean, ByVal body As String) As
                 Tmp.ReadReturn("response" & CType(z, String), Response)
                 Do While Response <> "500 Return parameter was not found."
                     y += 1
-                    ReDim Preserve output(CType(y, Int32))
-                    output(CType(y, Int32)) = CType(Response, Int64)
+                    ReDim Preserve output(y)
+                    output(y) = CType(Response, Int64)
                     z += 1
                     Tmp.ReadReturn("response" & CType(z, String), Response)
                 Loop
@@ -3105,8 +3105,8 @@ ByVal subject As String, ByVal IsExpression As Boolean, ByVal body As String) As
                 Tmp.ReadReturn("response" & CType(z, String), Response)
                 Do While Response <> "500 Return parameter was not found."
                     y += 1
-                    ReDim Preserve output(CType(y, Int32))
-                    output(CType(y, Int32)) = Response
+                    ReDim Preserve output(y)
+                    output(y) = Response
                     z += 1
                     Tmp.ReadReturn("response" & CType(z, String), Response)
                 Loop
@@ -3206,9 +3206,9 @@ ByVal subject As String, ByVal IsExpression As Boolean, ByVal body As String) As
             Tmp.Method = "AssignVariable"
             Tmp.AddParam("Param1", name)
             If isExpression = True Then
-                Tmp.AddParam("Param2", CType(1, String))
+                Tmp.AddParam("Param2", "1")
             Else
-                Tmp.AddParam("Param2", CType(0, String))
+                Tmp.AddParam("Param2", "0")
             End If
             Tmp.AddParam("Param3", value)
             Tmp.sendAndLoad("http://" & IP & "/RPC", Tmp, "POST")
@@ -3564,9 +3564,9 @@ ByVal subject As String, ByVal IsExpression As Boolean, ByVal body As String) As
             Tmp.Method = "Log_Write"
             Tmp.AddParam("Param1", FileName)
             If IsExpression Then
-                Tmp.AddParam("Param2", ("1"))
+                Tmp.AddParam("Param2", "1")
             Else
-                Tmp.AddParam("Param2", ("0"))
+                Tmp.AddParam("Param2", "0")
             End If
             Tmp.AddParam("Param3", Buffer)
             Tmp.AddParam("Param4", CType(MaxSize, String))

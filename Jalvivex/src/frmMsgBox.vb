@@ -97,7 +97,7 @@ Public Class frmMsgBox
 
         'now set the height and visibility of the txtDetails
         'based on how many lines are in it.
-        Dim iLines As Integer = CInt(txtDetails.Lines.Length)
+        Dim iLines As Integer = txtDetails.Lines.Length
         txtDetails.ScrollBars = ScrollBars.None
         Select Case iLines
             Case Is < 1
